@@ -64,6 +64,7 @@ Partial Class Form1
         '
         'datetimePicker
         '
+        Me.datetimePicker.CustomFormat = "MM/dd/yyyy"
         Me.datetimePicker.Format = System.Windows.Forms.DateTimePickerFormat.Custom
         Me.datetimePicker.Location = New System.Drawing.Point(132, 119)
         Me.datetimePicker.Name = "datetimePicker"
