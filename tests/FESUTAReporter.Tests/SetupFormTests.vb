@@ -73,11 +73,14 @@ Public Class SetupFormTests
         setup.Close()
     End Sub
 
-    <Fact>
-    Sub SqlTestConnectsWithTheValuesOnScreen()
-        SaveSetup(database:="SQLTEST")
+    <Theory>
+    <InlineData("suta-pass", "SQL Database Connection Successful.")>
+    <InlineData("wrong", "SQL Database Connection failed.")>
+    Sub SqlTestConnectsWithTheValuesOnScreen(password As String, message As String)
+        WriteDatabase("SQLTEST")
+        SaveSetup(database:="SQLTEST", sqlPassword:=password)
         Dim setup = Open(New SetupForm)
-        Assert.Equal({"SQL Database Connection failed."}, Click(setup.btnTestSQL))
+        Assert.Equal({message}, Click(setup.btnTestSQL))
         setup.Close()
     End Sub
 End Class
