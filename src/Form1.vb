@@ -436,6 +436,8 @@ Public Class Form1
                 If Not ht.ContainsKey(emp_id) Then
                     MessageBox.Show("Unable to retrieve FE SUTA for employee: " & emp_id)
                     Me.Cursor = Cursors.Default
+                    sqlreader.Close()
+                    sqlconn.Close()
                     Exit Sub
                 Else
                 End If
@@ -506,6 +508,8 @@ Public Class Form1
             mainFormStatusLabel.Text = msg
             MessageBox.Show(msg)
             Me.Cursor = Cursors.Default
+            sqlreader.Close()
+            sqlconn.Close()
             Exit Sub
         End If
         ' write the header.
@@ -548,6 +552,9 @@ Public Class Form1
             If Not ht.ContainsKey(emp_id) Then
                 MessageBox.Show("Unable to retrieve FE SUTA for employee: " & emp_id)
                 Me.Cursor = Cursors.Default
+                ims_file.Close()
+                sqlreader.Close()
+                sqlconn.Close()
                 Exit Sub
             Else
             End If
@@ -609,8 +616,9 @@ Public Class Form1
                 While ute.MoveNext()
                     uteentry = ute.Current
                     loop_SUTAEmp = uteentry.Value
-                    ' test if identical ssns and differnt emp id's
-                    If (rowSUTAEmp.s_member_ssn = loop_SUTAEmp.s_member_ssn And
+                    ' test if identical ssns and differnt emp id's; an empty ssn matches no one
+                    If (rowSUTAEmp.s_member_ssn <> "" And
+                        rowSUTAEmp.s_member_ssn = loop_SUTAEmp.s_member_ssn And
                         rowSUTAEmp.s_emp_id <> loop_SUTAEmp.s_emp_id And
                         loop_SUTAEmp.m_amount_month_1 <> 0) Then
                         ' Only month amounts move. m_amount_YTD and the names stay with each

@@ -66,8 +66,12 @@ Public Class SetupForm
             ' below get a value and 0 is what gets saved.
             txtWageLimit.Text = "0"
         End If
-        ' Both sides of And are evaluated, so the limit text is converted to a number even when
-        ' the limit box is unchecked.
+        ' The limit text is converted to a number below even when the limit box is unchecked, so
+        ' text that is not a number stops the save here.
+        If Not IsNumeric(txtWageLimit.Text) Then
+            MessageBox.Show("Wage Limit must be a number.")
+            Exit Sub
+        End If
         If chkLimitApplies.Checked = True And CDbl(txtWageLimit.Text) = 0 Then
             MessageBox.Show("If Limit is enabled, a Wage Limit must be provided.")
             Exit Sub
@@ -170,7 +174,8 @@ Public Class SetupForm
         ' connect to FE
         objFE = New AFNDotNetAPI.FE_API
         ' The test uses the unsaved values on screen, so it can pass before Ok is pressed.
-        If objFE.Init("YOUR_FE_SERIAL_KEY", textBoxFEUsername.Text, textBoxFEPassword.Text, CInt(textBoxDatabaseNo.Text), "", AFNDotNetAPI.AppMode.amStandalone) Then
+        ' A database number that is not a number fails the test.
+        If IsNumeric(textBoxDatabaseNo.Text) AndAlso objFE.Init("YOUR_FE_SERIAL_KEY", textBoxFEUsername.Text, textBoxFEPassword.Text, CInt(textBoxDatabaseNo.Text), "", AFNDotNetAPI.AppMode.amStandalone) Then
             MessageBox.Show("FE Connection Successful.")
         Else
             MessageBox.Show("FE Connection failed.")
@@ -195,6 +200,7 @@ Public Class SetupForm
             ' Every failure, including a bad instance, database or login, ends in the same
             ' message.
             connection.Open()
+            connection.Close()
         Catch ex As Exception
             MessageBox.Show("SQL Database Connection failed.")
             Exit Sub

@@ -40,6 +40,17 @@ Public Class ReportTests
         Assert.Matches("^S,Ann,Last100[12],111111111,300\.00$", filing(1))
     End Sub
 
+    <Fact>
+    Sub EmployeesWithoutAnSsnAreNotRolledTogether()
+        UseFE("1001,,All pay types", "1002,,All pay types")
+        WriteDatabase("NOSSN", "1001,Ann,2026-03-31,REG,100", "1002,Bob,2026-03-31,REG,200")
+        SaveSetup(database:="NOSSN")
+        Report("03/31/2026")
+        Dim filing = ReportLines("Filing", March1, March31)
+        Assert.Equal("E,123456789,7654321,300.0000,0", filing(0))
+        Assert.Equal({"S,Ann,Last1001,,100.00", "S,Bob,Last1002,,200.00"}, filing.Skip(1).OrderBy(Function(line) line))
+    End Sub
+
     <Theory>
     <InlineData(True, "E,123456789,7654321,600.0000,0|S,Bob,Last1002,222222222,100.00|S,Cy,Last1003,333333333,500.00")>
     <InlineData(False, "E,123456789,7654321,900.0000,0|S,Ann,Last1001,111111111,100.00|S,Bob,Last1002,222222222,300.00|S,Cy,Last1003,333333333,500.00")>

@@ -20,6 +20,7 @@ Public Class SetupFormTests
     <Theory>
     <InlineData("4", "15000", "REIMB", "Datbase Number must be 0,1,2,3")>
     <InlineData("0", "", "REIMB", "If Limit is enabled, a Wage Limit must be provided.")>
+    <InlineData("0", "abc", "REIMB", "Wage Limit must be a number.")>
     <InlineData("0", "15000", "O'T", "Invalid characters found in non-taxable pay types.  Please remove.")>
     <InlineData("0", "15000", "O""T", "Invalid characters found in non-taxable pay types.  Please remove.")>
     Sub OkChecksStopTheSave(databaseNo As String, wageLimit As String, nonTaxable As String, message As String)
@@ -61,14 +62,15 @@ Public Class SetupFormTests
     End Sub
 
     <Theory>
-    <InlineData("payroll-pass", "FE Connection Successful.")>
-    <InlineData("wrong", "FE Connection failed.")>
-    Sub FETestSignsInWithTheValuesOnScreen(password As String, message As String)
+    <InlineData("payroll-pass", "0", "FE Connection Successful.")>
+    <InlineData("wrong", "0", "FE Connection failed.")>
+    <InlineData("payroll-pass", "", "FE Connection failed.")>
+    Sub FETestSignsInWithTheValuesOnScreen(password As String, databaseNo As String, message As String)
         UseFE("1001,111-11-1111,All pay types")
         Dim setup = Open(New SetupForm)
         setup.textBoxFEUsername.Text = "payroll"
         setup.textBoxFEPassword.Text = password
-        setup.textBoxDatabaseNo.Text = "0"
+        setup.textBoxDatabaseNo.Text = databaseNo
         Assert.Equal({message}, Click(setup.btnTestFE))
         setup.Close()
     End Sub
