@@ -335,7 +335,7 @@ Public Class Form1
         ' no filing file exists until it is written at the end. False from DeleteFileIfExists
         ' means File.Delete threw, for example because another program holds the file open.
         If (DeleteFileIfExists(s_report_path + "\" + s_filename_filing) = False) Then
-            msg = "The output excel file cannot be opened for output: " + s_report_path + "\" + s_filename_filing + chr(13) + chr(10) + " Is it open in Excel?"
+            msg = "The output excel file cannot be opened for output: " + s_report_path + "\" + s_filename_filing + vbCrLf + " Is it open in Excel?"
             MessageBox.Show(msg)
             Return
         End If
@@ -349,7 +349,7 @@ Public Class Form1
         End Try
         filing_file.Close()
         If (DeleteFileIfExists(s_report_path + "\" + s_filename_filing) = False) Then
-            msg = "The output excel file cannot be opened for output: " + s_report_path + "\" + s_filename_filing + chr(13) + chr(10) + " Is it open in Excel?"
+            msg = "The output excel file cannot be opened for output: " + s_report_path + "\" + s_filename_filing + vbCrLf + " Is it open in Excel?"
             MessageBox.Show(msg)
             Return
         End If
@@ -379,7 +379,7 @@ Public Class Form1
             sqlconn = New SqlClient.SqlConnection(connectionstring)
             sqlconn.Open()
         Catch ex As Exception
-            MessageBox.Show("SQL Database Connection failed.  Settings for connection:" + Chr(13) + Chr(10) + "Database:" + "[" + My.Settings.Database + "]" + Chr(13) + Chr(10) + "Data Source:" + "[" + My.Settings.DatabaseInstance + "]")
+            MessageBox.Show("SQL Database Connection failed.  Settings for connection:" + vbCrLf + "Database:" + "[" + My.Settings.Database + "]" + vbCrLf + "Data Source:" + "[" + My.Settings.DatabaseInstance + "]")
             MessageBox.Show(ex.Message)
             Exit Sub
         End Try
@@ -391,14 +391,14 @@ Public Class Form1
             ' Prior-year query: pay from 1 January through the end of the period before this one,
             ' used only to build m_amount_YTD for the limit. The ordinals read below (0 emp id, 7
             ' RECORDTYPE as Byte, 9 amount as Decimal) depend on this select list order. The
-            ' Chr(9) tabs keep each join from running into the word before it.
+            ' vbTab characters keep each join from running into the word before it.
             sqlcmd.CommandText = "Select emp.USERDEFINEDID as 'emp id', Name.KEYNAME  as 'last_name', Name.FIRSTNAME  as 'first_name', " & _
                 "Case when name.GENDER = 1 then 'M' when name.GENDER = 2 then 'F' Else 'Other' End As 'member_gender', calc.PY7CALCULATIONSID, " & _
                 "Convert(VARCHAR(10), calc.PERIODENDDATE, 101) as 'PERIODENDDATE', Convert(VARCHAR(10), calcbatch.PAYDATE, 101) As 'PAYDATE', comptype.RECORDTYPE, comptype.USERDEFINEDID, alloc.amount as 'pay_amount' From PY7EMPLOYEES emp " & _
                 "Left Join PY7EMPLOYEECOMPTYPES empcomp on emp.PY7EMPLOYEESID = empcomp.PY7EMPLOYEESID " & _
-                "Left Join PY7CALCULATIONS calc on emp.PY7EMPLOYEESID = calc.PY7EMPLOYEESID" & Chr(9) & "Left Join PY7ALLOCATIONS alloc on calc.PY7CALCULATIONSID = alloc.PY7CALCULATIONSID " & _
+                "Left Join PY7CALCULATIONS calc on emp.PY7EMPLOYEESID = calc.PY7EMPLOYEESID" & vbTab & "Left Join PY7ALLOCATIONS alloc on calc.PY7CALCULATIONSID = alloc.PY7CALCULATIONSID " & _
                 "Left Join PY7COMPTYPES comptype on empcomp.PY7COMPTYPESID = comptype.PY7COMPTYPESID " & _
-                "Left Join PY7CALCBATCH calcbatch on calcbatch.PY7CALCBATCHID = calc.PY7CALCBATCHID" & Chr(9) & "Left Join NAME name on NAME.NAMEID = emp.EMPLOYEENAMEID " & _
+                "Left Join PY7CALCBATCH calcbatch on calcbatch.PY7CALCBATCHID = calc.PY7CALCBATCHID" & vbTab & "Left Join NAME name on NAME.NAMEID = emp.EMPLOYEENAMEID " & _
                 "where calcbatch.PAYDATE >= @startDate and calcbatch.PAYDATE <= @endDate and " & _
                 "comptype.RECORDTYPE = 2 And alloc.PY7EMPLOYEECOMPTYPESID = empcomp.PY7EMPLOYEECOMPTYPESID "
             sqlcmd.Parameters.AddWithValue("@startDate", rep_year_first_day)
@@ -480,9 +480,9 @@ Public Class Form1
             "Case when name.GENDER = 1 then 'M' when name.GENDER = 2 then 'F' Else 'Other' End As 'member_gender', calc.PY7CALCULATIONSID, " & _
             "Convert(VARCHAR(10), calc.PERIODENDDATE, 101) as 'PERIODENDDATE', Convert(VARCHAR(10), calcbatch.PAYDATE, 101) As 'PAYDATE', comptype.RECORDTYPE, comptype.USERDEFINEDID, alloc.amount as 'pay_amount' From PY7EMPLOYEES emp " & _
             "Left Join PY7EMPLOYEECOMPTYPES empcomp on emp.PY7EMPLOYEESID = empcomp.PY7EMPLOYEESID " & _
-            "Left Join PY7CALCULATIONS calc on emp.PY7EMPLOYEESID = calc.PY7EMPLOYEESID" & Chr(9) & "Left Join PY7ALLOCATIONS alloc on calc.PY7CALCULATIONSID = alloc.PY7CALCULATIONSID " & _
+            "Left Join PY7CALCULATIONS calc on emp.PY7EMPLOYEESID = calc.PY7EMPLOYEESID" & vbTab & "Left Join PY7ALLOCATIONS alloc on calc.PY7CALCULATIONSID = alloc.PY7CALCULATIONSID " & _
             "Left Join PY7COMPTYPES comptype on empcomp.PY7COMPTYPESID = comptype.PY7COMPTYPESID " & _
-            "Left Join PY7CALCBATCH calcbatch on calcbatch.PY7CALCBATCHID = calc.PY7CALCBATCHID" & Chr(9) & "Left Join NAME name on NAME.NAMEID = emp.EMPLOYEENAMEID " & _
+            "Left Join PY7CALCBATCH calcbatch on calcbatch.PY7CALCBATCHID = calc.PY7CALCBATCHID" & vbTab & "Left Join NAME name on NAME.NAMEID = emp.EMPLOYEENAMEID " & _
             "where calcbatch.PAYDATE >= @startDate and calcbatch.PAYDATE <= @endDate and " & _
             "comptype.RECORDTYPE = 2 And alloc.PY7EMPLOYEECOMPTYPESID = empcomp.PY7EMPLOYEECOMPTYPESID "
         sqlcmd.Parameters.AddWithValue("@startDate", first_day_of_last_period_month)
