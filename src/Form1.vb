@@ -149,7 +149,7 @@ Public Class Form1
         Dim pay_period_end As Date
         Dim first_day_of_last_period_month As Date
         Dim rep_year_first_day As Date
-        Dim filteredStaus As Boolean
+        Dim load_ytd_pay As Boolean
         Dim second_last_pay_date As Date
         Dim s_filename_IMS As String
         Dim s_filename_filing As String
@@ -164,14 +164,14 @@ Public Class Form1
         Dim over_limit_amt As Decimal
         Dim aNode As KeyValuePair(Of String, String)
 
-        Dim ty As IDictionaryEnumerator
+        Dim row_enumerator As IDictionaryEnumerator
         Dim entry As DictionaryEntry
-        Dim ute As IDictionaryEnumerator
-        Dim uteentry As DictionaryEntry
+        Dim loop_enumerator As IDictionaryEnumerator
+        Dim loop_entry As DictionaryEntry
 
         Dim excludeTypes As String
         Dim excludeValues As New List(Of String)
-        Dim test
+        Dim sort_ssn
 
         Dim counter As Integer
         Dim dictSSN As Dictionary(Of String, String)
@@ -278,7 +278,7 @@ Public Class Form1
         ' "01/01" reads the same under month-first and day-first culture settings.
         rep_year_first_day = CDate("01/01/" & Year(Me.datetimePicker.Text))
 
-        filteredStaus = True
+        load_ytd_pay = True
         ' capture the most recent month of data 
         If (checkBoxReportQuarter.Checked = False) Then
             ' capture the first day of the month
@@ -286,7 +286,7 @@ Public Class Form1
             ' January has no earlier month in the year, so the prior-year query is skipped and
             ' this run does not set m_amount_YTD.
             If (Month(Me.datetimePicker.Text) = 1) Then
-                filteredStaus = False
+                load_ytd_pay = False
             Else
                 ' The prior-year range ends on the last day of the previous month, so it never
                 ' overlaps the current period query.
@@ -298,7 +298,7 @@ Public Class Form1
             first_day_of_last_period_month = GetFirstDayOfMonth(Month(Me.datetimePicker.Text) - 2, Year(Me.datetimePicker.Text))
             ' if Q1 then there is no pay in this Quarter
             If Month(Me.datetimePicker.Text) = 3 Then
-                filteredStaus = False
+                load_ytd_pay = False
             Else
                 ' The prior-year range ends at the close of the previous quarter, for example 31
                 ' March for a June quarter end.
@@ -385,7 +385,7 @@ Public Class Form1
         End Try
 
         ' load the prior year. 
-        If (filteredStaus = True) Then
+        If (load_ytd_pay = True) Then
 
             sqlcmd = sqlconn.CreateCommand()
             ' Prior-year query: pay from 1 January through the end of the period before this one,
@@ -604,18 +604,18 @@ Public Class Form1
         ' Accumulate Data to FE record so we don't end up with multiple records for the same month
         row_amount_month = 0
         enterprise_non_alloc_pay_amount = 0
-        ty = ht.GetEnumerator()
+        row_enumerator = ht.GetEnumerator()
         '''' **** 1.1.2 ajust totals for cooperative employees - roll them all into the first employee id, ditch the 
         ' remainder of non-primary camp employees, prepare for enterprise group busn calculation.
-        While ty.MoveNext()
-            entry = ty.Current
+        While row_enumerator.MoveNext()
+            entry = row_enumerator.Current
             rowSUTAEmp = entry.Value
 
             If (rowSUTAEmp.m_amount_month_1 <> 0 And rowSUTAEmp.s_SUTA <> "N") Then
-                ute = ht.GetEnumerator()
-                While ute.MoveNext()
-                    uteentry = ute.Current
-                    loop_SUTAEmp = uteentry.Value
+                loop_enumerator = ht.GetEnumerator()
+                While loop_enumerator.MoveNext()
+                    loop_entry = loop_enumerator.Current
+                    loop_SUTAEmp = loop_entry.Value
                     ' test if identical ssns and differnt emp id's; an empty ssn matches no one
                     If (rowSUTAEmp.s_member_ssn <> "" And
                         rowSUTAEmp.s_member_ssn = loop_SUTAEmp.s_member_ssn And
@@ -634,9 +634,9 @@ Public Class Form1
 
         ' apply limit....
         If (limit_amount > 0) Then
-            ty = ht.GetEnumerator()
-            While ty.MoveNext()
-                entry = ty.Current
+            row_enumerator = ht.GetEnumerator()
+            While row_enumerator.MoveNext()
+                entry = row_enumerator.Current
                 rowSUTAEmp = entry.Value
                 If (rowSUTAEmp.m_amount_month_1 <> 0 And rowSUTAEmp.s_SUTA <> "N") Then
                     ' When YTD pay before this period is already over the limit, none of this
@@ -657,9 +657,9 @@ Public Class Form1
 
         ' update total row with actual total.
         ' update the count of records tied to the filling amount.
-        ty = ht.GetEnumerator()
-        While ty.MoveNext()
-            entry = ty.Current
+        row_enumerator = ht.GetEnumerator()
+        While row_enumerator.MoveNext()
+            entry = row_enumerator.Current
             rowSUTAEmp = entry.Value
             If (rowSUTAEmp.m_amount_month_1 <> 0 And rowSUTAEmp.s_SUTA <> "N") Then
                 ' capture sum
@@ -669,19 +669,19 @@ Public Class Form1
 
         ' populate the dictionary and sort by ssn.
         dictSSN = New Dictionary(Of String, String)
-        ty = ht.GetEnumerator()
-        While ty.MoveNext()
-            entry = ty.Current
+        row_enumerator = ht.GetEnumerator()
+        While row_enumerator.MoveNext()
+            entry = row_enumerator.Current
             rowSUTAEmp = entry.Value
-            test = rowSUTAEmp.s_member_ssn
+            sort_ssn = rowSUTAEmp.s_member_ssn
             ' Employees without an SSN get this placeholder for sorting only. The filing row still
             ' writes s_member_ssn.
-            If (test = Nothing) Then
-                test = "###-##-####"
+            If (sort_ssn = Nothing) Then
+                sort_ssn = "###-##-####"
             End If
             ' Keyed by employee id, which is unique because it is also the ht key. The SSN value
             ' is used only for sorting.
-            dictSSN.Add(rowSUTAEmp.s_emp_id, test)
+            dictSSN.Add(rowSUTAEmp.s_emp_id, sort_ssn)
 
             counter = counter + 1
 
