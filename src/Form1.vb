@@ -77,22 +77,14 @@ Public Class Form1
 
     Public Function GetLastDayOfMonth(ByVal intMonth, ByVal intYear) As Date
         ' Purpose: returns last day of the month for the given month/year
-        Dim dtmTemp As Date
-
         ' Day 0 of the following month is the last day of the requested month. Month 12 gives
         ' DateSerial(year, 13, 0), which rolls into the next year and returns 31 December.
-        dtmTemp = DateSerial(intYear, intMonth + 1, 0)
-
-        GetLastDayOfMonth = dtmTemp
+        Return DateSerial(intYear, intMonth + 1, 0)
     End Function
 
     Public Function GetFirstDayOfMonth(ByVal intMonth, ByVal intYear) As Date
         ' Purpose: Returns first day of given month/year
-        Dim dtmTemp As Date
-
-        dtmTemp = DateSerial(intYear, intMonth, 1)
-
-        GetFirstDayOfMonth = dtmTemp
+        Return DateSerial(intYear, intMonth, 1)
     End Function
 
     Private Sub CreateFolderIfNeeded(ByVal s_Path As Object)
